@@ -12,7 +12,7 @@ Public Class frmAbout
         objAssemble = System.Reflection.Assembly.GetExecutingAssembly()
         ' The name must match the embedded resource exactly; if no stream is found, the Icon
         ' constructor throws and the form cannot open.
-        mNormalIcon = New System.Drawing.Icon(objAssemble.GetManifestResourceStream("nemchi.ico"))
+        mNormalIcon = New System.Drawing.Icon(objAssemble.GetManifestResourceStream("com.evvavo.nemchi.ico"))
 
         'この呼び出しは Windows フォーム デザイナで必要です。
         InitializeComponent()
