@@ -8,7 +8,7 @@ Public Class StartTests
         dialog.txtServer.Text = "127.0.0.1"
         dialog.txtUser.Text = "alice"
         dialog.txtPass.Text = "secret"
-        dialog.ValidateChildren()
+        Leave(dialog.txtPass)
         dialog.btnAccept.PerformClick()
     End Sub
 

@@ -16,6 +16,7 @@ Public Module Ui
     Private ticker As System.Windows.Forms.Timer
     ''' <summary>The texts of the message boxes answered so far.</summary>
     Public ReadOnly Messages As New List(Of String)()
+    Private ReadOnly unexpected As New List(Of String)()
 
     Sub New()
         Dim thread As New Thread(Sub()
@@ -36,7 +37,9 @@ Public Module Ui
                      Try
                          answers.Clear()
                          Messages.Clear()
+                         unexpected.Clear()
                          body()
+                         Assert.Empty(unexpected)
                          Assert.Empty(answers)
                      Catch ex As Exception
                          failure = ex
@@ -62,13 +65,24 @@ Public Module Ui
     End Sub
 
     Private Sub Tick(ByVal sender As Object, ByVal e As EventArgs)
-        If answers.Count = 0 Then Return
         For index As Integer = Application.OpenForms.Count - 1 To 0 Step -1
             Dim form As Form = Application.OpenForms(index)
             If form.Modal AndAlso form.Visible AndAlso Not answered.Contains(form) Then
                 answered.Add(form)
-                Dim stepAction As Action(Of Form) = answers.Dequeue()
-                form.BeginInvoke(New MethodInvoker(Sub() stepAction(form)))
+                ' A dialog that the test did not expect is noted and cancelled.
+                Dim stepAction As Action(Of Form) = Sub(f)
+                                                        unexpected.Add(Text(f))
+                                                        f.DialogResult = DialogResult.Cancel
+                                                    End Sub
+                If 0 < answers.Count Then stepAction = answers.Dequeue()
+                form.BeginInvoke(New MethodInvoker(Sub()
+                                                       Try
+                                                           stepAction(form)
+                                                       Catch ex As Exception
+                                                           unexpected.Add(ex.ToString())
+                                                           form.DialogResult = DialogResult.Cancel
+                                                       End Try
+                                                   End Sub))
                 Return
             End If
         Next
@@ -77,13 +91,18 @@ Public Module Ui
     ''' <summary>Answers a message box with the button given, keeping its text.</summary>
     Public Function Reply(ByVal result As DialogResult) As Action(Of Form)
         Return Sub(box)
-                   Dim text As String = ""
-                   For Each field As FieldInfo In box.GetType().GetFields(BindingFlags.NonPublic Or BindingFlags.Instance)
-                       If field.FieldType Is GetType(String) Then text &= CStr(field.GetValue(box)) & ControlChars.Lf
-                   Next
-                   Messages.Add(text)
+                   Messages.Add(Text(box))
                    box.DialogResult = result
                End Sub
+    End Function
+
+    ''' <summary>A form's caption and, for a message box, its message.</summary>
+    Private Function Text(ByVal form As Form) As String
+        Dim found As String = form.Text
+        For Each field As FieldInfo In form.GetType().GetFields(BindingFlags.NonPublic Or BindingFlags.Instance)
+            If field.FieldType Is GetType(String) Then found &= ControlChars.Lf & CStr(field.GetValue(form))
+        Next
+        Return found
     End Function
 
     ''' <summary>Waits, with the messages pumped, until the condition holds.</summary>
@@ -96,12 +115,19 @@ Public Module Ui
         Loop
     End Sub
 
+    ''' <summary>What leaving the control does: Validating, then Validated unless cancelled.</summary>
+    Public Sub Leave(ByVal control As Control)
+        Dim e As New ComponentModel.CancelEventArgs()
+        CallPrivate(control, "OnValidating", e)
+        If Not e.Cancel Then CallPrivate(control, "OnValidated", EventArgs.Empty)
+    End Sub
+
     Public Function GetField(ByVal target As Object, ByVal name As String) As Object
         Return target.GetType().GetField(name, BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(target)
     End Function
 
     Public Function CallPrivate(ByVal target As Object, ByVal name As String, ByVal ParamArray args() As Object) As Object
-        Return target.GetType().GetMethod(name, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(target, args)
+        Return target.GetType().GetMethod(name, BindingFlags.NonPublic Or BindingFlags.Instance, Nothing, Type.GetTypeArray(args), Nothing).Invoke(target, args)
     End Function
 
     ''' <summary>

@@ -80,8 +80,8 @@ Public Class ImapCommand
             Throw New IO.IOException("メール一覧の取得に失敗しました")
         End If
         Dim mails As New ArrayList()
-        Dim header As ArrayList
-        Dim uid As String
+        Dim header As ArrayList = Nothing
+        Dim uid As String = Nothing
         For Each line As String In lines
             Dim m As Match = Regex.Match(line, "^\* \d+ FETCH \(.*UID (\d+)")
             If m.Success Then

@@ -174,6 +174,9 @@ Public Class frmAccountSetting
 
     Private Sub cboTitle_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cboTitle.SelectedIndexChanged
         Try
+            ' Mono's ComboBox also raises this with no item selected, when a title is typed or the
+            ' selected item is removed; there is no account to show then.
+            If cboTitle.SelectedIndex = -1 Then Exit Sub
             ' Validation runs only when the user picks another entry; other causes switch
             ' silently. On failure the selection is set back to mCurrent.Title, which re-enters
             ' this handler as InvalidInput and reloads the same account without validating again.
@@ -267,11 +270,15 @@ Public Class frmAccountSetting
             ' A rename re-keys the same object under the new title, moving it to the end of the
             ' list.
             If mCurrent.Title <> cboTitle.Text.Trim Then
+                ' The new title is read first: Mono's ComboBox clears its text when the selected
+                ' item is removed, and shows the renamed item only when it is selected again.
+                Dim newTitle As String = cboTitle.Text
                 cboTitle.Items.Remove(mCurrent.Title)
                 mAccount.Remove(mCurrent.Title)
-                mCurrent.Title = cboTitle.Text
+                mCurrent.Title = newTitle
                 mAccount.Add(mCurrent.Title, mCurrent)
                 cboTitle.Items.Add(mCurrent.Title)
+                cboTitle.SelectedItem = mCurrent.Title
             End If
         Catch ex As Exception            'エラーが発生した
             MessageWindow.ShowErrorInfo(ex.Message)
