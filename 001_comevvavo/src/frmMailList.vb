@@ -169,6 +169,8 @@ Public Class frmMailList
                 SetWindowPos(Me.Handle, HWND_TOPMOST, 0, 0, 0, 0, SWP_NOSIZE + SWP_NOMOVE + SWP_NOACTIVATE + SWP_SHOWWINDOW)
                 SetWindowPos(Me.Handle, HWND_NOTOPMOST, 0, 0, 0, 0, SWP_NOSIZE + SWP_NOMOVE + SWP_NOACTIVATE)
             End If
+            ' Where user32 is only emulated, as under Mono, SWP_SHOWWINDOW leaves the form hidden.
+            Me.Visible = True
             Call FadeIn()
             mAfterClosed = False
 
