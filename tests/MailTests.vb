@@ -56,21 +56,28 @@ Public Class MailTests
     End Sub
 
     <Fact>
-    Public Sub FilteredMailIsHiddenButCheckIncludingHiddenListsIt()
+    Public Sub AFilterFromTheDialogHidesMailButCheckIncludingHiddenListsIt()
         Dim folder As String = NewUserFolder()
         Dim value As Setting = Prepared(folder, Account("imap", AccountSetting.ProtocolName.Imap))
-        Dim filter As New MailFilter()
-        filter.HeaderName = "Subject"
-        filter.TargetString = "weekly"
-        value.Filter.Add(filter)
         value.AtOnce = True
         value.ErrorIconOff = True
         SaveSetting(folder, value)
         Run(Sub()
                 Dim program As frmNotifyIcon = Nothing
                 Dim tray As NotifyIcon = Start(program)
+                Assert.Equal("新着 : 2件　非通知 : 0件", tray.Text)
+                Assert.True(program.timAnimation.Enabled)
+                Answer(Sub(form)
+                           Dim dialog As com.evvavo.frmFilterEdit = CType(form, com.evvavo.frmFilterEdit)
+                           dialog.tvFilter.SelectedNode = dialog.tvFilter.Nodes(0)
+                           dialog.btnAddAnd.PerformClick()
+                           dialog.cboHeader.Text = "Subject"
+                           dialog.txtString.Text = "weekly"
+                           dialog.btnAccept.PerformClick()
+                       End Sub)
+                Click(program, "フィルタ設定")
+                Click(program, "いますぐ確認")
                 Assert.Equal("新着 : 1件　非通知 : 1件", tray.Text)
-                Assert.True(program.IconAnimation OrElse program.timAnimation.Enabled)
                 Click(program, "非通知も含めて確認")
                 Assert.Equal("新着 : 2件　非通知 : 0件", tray.Text)
                 Assert.Equal(2, Rows(program).Length)
