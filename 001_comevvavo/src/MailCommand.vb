@@ -1,5 +1,5 @@
 ''' <summary>
-''' Base of the protocol commands: keeps the protocol log, one line a entry, that the commands fill
+''' Base of the protocol commands: keeps the protocol log, one line an entry, that the commands fill
 ''' and MailControl drains.
 ''' </summary>
 Public Class MailCommand
