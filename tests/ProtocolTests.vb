@@ -1,18 +1,19 @@
 ''' <summary>PopMailController and ImapMailControl against the loopback Dovecot, driven as frmNotifyIcon.GetMail drives them.</summary>
 Public Class ProtocolTests
 
-    Private Shared Function Control(ByVal protocol As AccountSetting.ProtocolName) As MailControl
-        If protocol = AccountSetting.ProtocolName.Imap Then Return New ImapMailControl()
-        Return New PopMailController()
-    End Function
-
-    Private Shared Function Check(ByVal protocol As AccountSetting.ProtocolName, ByVal user As String, ByRef log As String) As List(Of MailItem)
-        Dim ac As AccountSetting = Account("test", protocol, user)
-        Dim mc As MailControl = Control(protocol)
+    ''' <summary>The control for the account's protocol, set from it as GetMail sets it.</summary>
+    Private Shared Function Control(ByVal ac As AccountSetting) As MailControl
+        Dim mc As MailControl = New PopMailController()
+        If ac.Protocol = AccountSetting.ProtocolName.Imap Then mc = New ImapMailControl()
         mc.ServerName = ac.Server
         mc.PortNumber = ac.Port
         mc.UserID = ac.User
         mc.Password = ac.Password
+        Return mc
+    End Function
+
+    Private Shared Function Check(ByVal protocol As AccountSetting.ProtocolName, ByVal user As String, ByRef log As String) As List(Of MailItem)
+        Dim mc As MailControl = Control(Account("test", protocol, user))
         mc.TimeOut = 5000
         mc.Connect()
         Assert.True(mc.Login())
@@ -56,12 +57,7 @@ Public Class ProtocolTests
     <InlineData(AccountSetting.ProtocolName.Pop3)>
     <InlineData(AccountSetting.ProtocolName.Imap)>
     Public Sub AWrongPasswordFailsTheLogin(ByVal protocol As AccountSetting.ProtocolName)
-        Dim mc As MailControl = Control(protocol)
-        Dim ac As AccountSetting = Account("test", protocol, "alice", "wrong")
-        mc.ServerName = ac.Server
-        mc.PortNumber = ac.Port
-        mc.UserID = ac.User
-        mc.Password = ac.Password
+        Dim mc As MailControl = Control(Account("test", protocol, "alice", "wrong"))
         mc.Connect()
         Assert.False(mc.Login())
         mc.Close()
