@@ -238,7 +238,7 @@ Public Class DialogTests
             Sub(form)
                 Dim about As frmAbout = CType(form, frmAbout)
                 Assert.NotNull(about.PictureBox1.Image)
-                Assert.StartsWith("Version ", about.lblVersion.Text)
+                Assert.Equal("Version 1.0.0", about.lblVersion.Text)
                 Assert.Equal("http://www.sample-site.example", about.llbWeb.Links(0).LinkData)
                 Assert.Equal("mailto:info@sample-site.example", about.llbMail.Links(0).LinkData)
                 about.Close()

@@ -54,6 +54,7 @@ Partial Class frmAbout
         '
         'frmAbout
         '
+        Me.AutoScaleBaseSize = New System.Drawing.Size(5, 12)
         Me.ClientSize = New System.Drawing.Size(296, 96)
         Me.Controls.Add(Me.PictureBox1)
         Me.Controls.Add(Me.lblVersion)

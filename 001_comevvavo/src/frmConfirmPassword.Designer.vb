@@ -52,6 +52,7 @@ Partial Class frmConfirmPassword
         'frmConfirmPassword
         '
         Me.AcceptButton = Me.btnOK
+        Me.AutoScaleBaseSize = New System.Drawing.Size(5, 12)
         Me.CancelButton = Me.btnCancel
         Me.ClientSize = New System.Drawing.Size(296, 132)
         Me.Controls.Add(Me.Label1)
