@@ -231,6 +231,24 @@ Public Class DialogTests
     End Sub
 
     <Fact>
+    Public Sub AFailedSaveAfterTheFilterDialogLeavesTheMenusAndTimerOn()
+        Dim folder As String = NewUserFolder()
+        Prepared(folder)
+        ' A folder where the oldest backup goes makes the backup rotation fail.
+        Directory.CreateDirectory(Path.Combine(folder, "setting.bin.5"))
+        Run(Sub()
+                Dim program As frmNotifyIcon = Nothing
+                Start(program)
+                Answer(Sub(form) CType(form, com.evvavo.frmFilterEdit).btnCancel.PerformClick(), Reply(DialogResult.OK))
+                Click(program, "フィルタ設定")
+                Assert.True(program.timCheck.Enabled)
+                Assert.True(Tray(program).ContextMenu.MenuItems(0).Enabled)
+                Directory.Delete(Path.Combine(folder, "setting.bin.5"))
+                Click(program, "終了")
+            End Sub)
+    End Sub
+
+    <Fact>
     Public Sub AboutShowsTheIconVersionAndLinks()
         Dim folder As String = NewUserFolder()
         Prepared(folder)

@@ -211,6 +211,13 @@ Public Class MailTests
                 CType(GetField(program, "mSetting"), Setting).DblClickTask = Setting.eDoubleClickTask.ClearNewNotify
                 doubleClick.Invoke(tray, New Object() {EventArgs.Empty})
                 Assert.False(program.timAnimation.Enabled)
+                ' While a dialog is open a double-click is ignored and the timer stays stopped.
+                Answer(Sub(form)
+                           doubleClick.Invoke(tray, New Object() {EventArgs.Empty})
+                           Assert.False(program.timCheck.Enabled)
+                           CType(form, com.evvavo.frmOptionSetting).btnCancel.PerformClick()
+                       End Sub)
+                Click(program, "オプション設定")
                 Click(program, "終了")
             End Sub)
     End Sub

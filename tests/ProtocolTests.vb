@@ -41,6 +41,8 @@ Public Class ProtocolTests
         Assert.Equal("山田太郎 <taro@example.jp>", mails(0).GetHeader("from"))
         Assert.Equal("日本語の件名です", mails(0).GetHeader("Subject"))
         Assert.Equal("Weekly news", mails(1).GetHeader("Subject"))
+        ' The blank line that ends the header is received as a line of its own.
+        Assert.Equal("", mails(0).HeaderText(mails(0).HeaderText.Count - 1))
         Assert.NotEqual(mails(0).Uid, mails(1).Uid)
         Assert.False(String.IsNullOrEmpty(mails(1).Uid))
         Assert.Contains("*****", log)

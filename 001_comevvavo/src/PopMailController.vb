@@ -44,9 +44,9 @@ Public Class PopMailController
             If cnt > 10 Then
                 Throw New Exception("メール一覧の取得に失敗しました" & vbCrLf & "同時に複数の場所で同じアカウントにアクセスしている可能性があります")
             End If
-        Loop While mailListData.Length <> uidlData.Length
+        Loop While mailListData IsNot Nothing AndAlso uidlData IsNot Nothing AndAlso mailListData.Length <> uidlData.Length
 
-        If mailListData Is Nothing Then Throw New Exception("メール一覧取得に失敗")
+        If mailListData Is Nothing Or uidlData Is Nothing Then Throw New Exception("メール一覧取得に失敗")
         ltn = mailListData.Length - 1
 
         For idx = 1 To ltn
@@ -55,6 +55,7 @@ Public Class PopMailController
             mailHead.Uid = uidlData(idx).data
             Me.mailList.Add(mailHead)
         Next
+        Return Me.mailList.Count
     End Function
 
     Public Overrides Function Login() As Boolean

@@ -86,14 +86,14 @@ Public Class TcpAsciiIO
             While 1
                 msg = sReader.ReadLine()
                 cnt += 1
-                If msg = Nothing And cnt < mTimeOut Then
+                If msg Is Nothing And cnt < mTimeOut Then
                     Thread.Sleep(1)
                     Application.DoEvents()
                 Else
                     Exit While
                 End If
             End While
-            If msg = Nothing Then Throw New Exception("サーバーから応答がありません")
+            If msg Is Nothing Then Throw New Exception("サーバーから応答がありません")
 
             Return msg
         Catch ex As Exception

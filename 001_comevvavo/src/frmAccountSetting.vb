@@ -272,7 +272,7 @@ Public Class frmAccountSetting
             If mCurrent.Title <> cboTitle.Text.Trim Then
                 ' The new title is read first: Mono's ComboBox clears its text when the selected
                 ' item is removed, and shows the renamed item only when it is selected again.
-                Dim newTitle As String = cboTitle.Text
+                Dim newTitle As String = cboTitle.Text.Trim
                 cboTitle.Items.Remove(mCurrent.Title)
                 mAccount.Remove(mCurrent.Title)
                 mCurrent.Title = newTitle

@@ -98,7 +98,8 @@ Public Class frmFilterEdit
 
     Private Sub btnAccept_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnAccept.Click
         Try
-            mSetting.Filter = Me.mFilters
+            ' mFilters is unset when loading failed; the settings' filter is then kept.
+            If Not mFilters Is Nothing Then mSetting.Filter = Me.mFilters
             Me.Close()
         Catch ex As Exception
             MessageWindow.ShowErrorInfo(ex.Message)

@@ -193,11 +193,11 @@ Public Class frmMailList
         ' settings.
         Dim r As Rectangle = Screen.GetBounds(Me)
 
-        If mGUISetting.ListPos.X < 0 Or r.Right < mGUISetting.ListPos.X Then
+        If mGUISetting.ListPos.X < r.Left Or r.Right < mGUISetting.ListPos.X Then
             mGUISetting.ListPos = New Point(0, mGUISetting.ListPos.Y)
             Me.Left = mGUISetting.ListPos.X
         End If
-        If mGUISetting.ListPos.Y < 0 Or r.Bottom < mGUISetting.ListPos.Y Then
+        If mGUISetting.ListPos.Y < r.Top Or r.Bottom < mGUISetting.ListPos.Y Then
             mGUISetting.ListPos = New Point(mGUISetting.ListPos.X, 0)
             Me.Top = mGUISetting.ListPos.Y
         End If
@@ -218,6 +218,7 @@ Public Class frmMailList
                 Me.Opacity = i / 100
             Next
         End If
+        mVisible = True
         Me.Opacity = 1
 
     End Sub
@@ -236,6 +237,7 @@ Public Class frmMailList
                 Next
             End If
         End If
+        mVisible = False
         Me.Opacity = 0
     End Sub
 

@@ -68,10 +68,13 @@ Public Class frmNotifyIcon
         End If
 
         Dim stream As System.IO.Stream = System.IO.File.Open(settingFile, System.IO.FileMode.Open)
-        Dim formatter As New System.Runtime.Serialization.Formatters.Binary.BinaryFormatter()
+        Try
+            Dim formatter As New System.Runtime.Serialization.Formatters.Binary.BinaryFormatter()
 
-        mGUISetting = DirectCast(formatter.Deserialize(stream), GUISetting)
-        stream.Close()
+            mGUISetting = DirectCast(formatter.Deserialize(stream), GUISetting)
+        Finally
+            stream.Close()
+        End Try
 
     End Sub
     Private Function GetGUISettingFile() As String
@@ -272,9 +275,10 @@ Public Class frmNotifyIcon
     End Sub
 
     Private Sub Initializenotifyicon()
-        ' The old tray icon is hidden before it is replaced. Without that, every rebuild (for
-        ' example each pause toggle) would leave another icon in the tray.
+        ' The old tray icon is hidden and disposed before it is replaced. Without that, every
+        ' rebuild (for example each pause toggle) would leave another icon in the tray.
         Me.notifyicon.Visible = False
+        Me.notifyicon.Dispose()
         Me.notifyicon = New System.Windows.Forms.NotifyIcon
         Me.notifyicon.Icon = Me.mNormalIcon
         Me.notifyicon.Text = Application.ProductName
@@ -368,6 +372,7 @@ Public Class frmNotifyIcon
         Catch ex As Exception
             MessageWindow.ShowErrorInfo(ex.Message)
             Me.ChangeMenuEnable(True)
+            Me.RestartTimer()
         End Try
 
     End Sub
@@ -376,6 +381,8 @@ Public Class frmNotifyIcon
             Me.ShowFilterEdit()
         Catch ex As Exception
             MessageWindow.ShowErrorInfo(ex.Message)
+            Me.ChangeMenuEnable(True)
+            Me.RestartTimer()
         End Try
     End Sub
     Public Sub CheckMailSelect(ByVal sender As Object, ByVal e As System.EventArgs)
@@ -499,7 +506,8 @@ Public Class frmNotifyIcon
         Catch ex As Exception
             MessageWindow.ShowErrorInfo(ex.Message)
         Finally
-            Me.RestartTimer()
+            ' A dialog still open keeps the menus disabled and restarts the timer when it closes.
+            If notifyicon.ContextMenu.MenuItems(0).Enabled Then Me.RestartTimer()
         End Try
 
 

@@ -214,7 +214,7 @@ Namespace MailChecker
             Try
                 Me.mErrorIconOff = info.GetBoolean(cErrorIconOff)
             Catch ex As Exception
-                Me.mErrorIconOff = True
+                Me.mErrorIconOff = False
             End Try
             Try
                 Me.mCommunicateIconOff = info.GetBoolean(cCommunicateIconOff)

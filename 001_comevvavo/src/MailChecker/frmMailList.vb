@@ -187,7 +187,7 @@ Public Class frmMailList
     End Sub
 
     Private Sub lstMailList_MouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles lstMailList.MouseMove
-        ResetTimer()
+        timShow.Stop()
     End Sub
 
     ''' <summary>

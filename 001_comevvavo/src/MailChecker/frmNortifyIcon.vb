@@ -69,10 +69,13 @@ Public Class frmNortifyIcon
     Public Function SaveData() As Boolean
         '設定を保存する
         Dim objStream As Stream = System.IO.File.Open("setting.bin", FileMode.Create)
-        Dim objFormatter As New BinaryFormatter
+        Try
+            Dim objFormatter As New BinaryFormatter
 
-        objFormatter.Serialize(objStream, mSetting)
-        objStream.Close()
+            objFormatter.Serialize(objStream, mSetting)
+        Finally
+            objStream.Close()
+        End Try
         Return True
     End Function
 
@@ -173,6 +176,7 @@ Public Class frmNortifyIcon
         Catch ex As Exception
             MessageWindow.ShowErrorInfo(ex.Message)
             Me.ChangeMenuEnable(True)
+            Me.timCheck.Start()
         End Try
     End Sub
 
@@ -182,6 +186,8 @@ Public Class frmNortifyIcon
             ShowFilterEdit()
         Catch ex As Exception
             MessageWindow.ShowErrorInfo(ex.Message)
+            Me.ChangeMenuEnable(True)
+            Me.timCheck.Start()
         End Try
     End Sub
 
@@ -486,6 +492,7 @@ Public Class frmNortifyIcon
 
     Private Sub frmNortifyIcon_Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles Me.Closing, frmNortifyIcon.Closing
         Try
+            SetListFrmInfo()
             SaveData()
         Catch ex As Exception
             MessageWindow.ShowErrorInfo(ex.Message)
