@@ -1,7 +1,7 @@
 Imports System.IO
 Imports System.Reflection
 
-''' <summary>The account, option, filter and About dialogs, opened from the tray menu (jobs 2, 3, 4, 12).</summary>
+''' <summary>The account, option, filter and About dialogs, opened from the tray menu.</summary>
 Public Class DialogTests
 
     Private Shared Function Prepared(ByVal folder As String) As Setting

@@ -1,7 +1,7 @@
 Imports System.IO
 Imports System.Reflection
 
-''' <summary>Checking mail from the tray menu against the loopback Dovecot, and the new-mail list (jobs 5 to 11).</summary>
+''' <summary>Checking mail from the tray menu against the loopback Dovecot, and the new-mail list.</summary>
 Public Class MailTests
 
     Private Shared Function Prepared(ByVal folder As String, ByVal ParamArray accounts() As AccountSetting) As Setting

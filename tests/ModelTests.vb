@@ -2,7 +2,7 @@ Imports System.IO
 Imports System.Runtime.Serialization
 Imports System.Runtime.Serialization.Formatters.Binary
 
-''' <summary>The filter rules, the header decoder, copies, and what setting.bin and gui.bin keep (jobs 4, 5, 16).</summary>
+''' <summary>The filter rules, the header decoder, copies, and what setting.bin and gui.bin keep.</summary>
 Public Class ModelTests
 
     Private Shared Function Mail(ByVal ParamArray headers() As String) As MailItem

@@ -1,6 +1,6 @@
 Imports System.IO
 
-''' <summary>Start, exit, broken settings and unhandled errors (jobs 1, 13, 14, 15).</summary>
+''' <summary>Start, exit, broken settings and unhandled errors.</summary>
 Public Class StartTests
 
     Private Shared Sub FillAccount(ByVal form As Form)
