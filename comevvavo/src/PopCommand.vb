@@ -38,11 +38,11 @@ Public Class PopCommand
     End Function
 
     Private Function ReceiveList(Optional ByVal noLog As Boolean = False) As ArrayList
-        Dim withoutEndMark As String = ReceiveLine(noLog)
+        Dim line As String = ReceiveLine(noLog)
         Dim list As New ArrayList()
-        While IsEndLine(withoutEndMark) = False
-            list.Add(withoutEndMark)
-            withoutEndMark = Receive(noLog)
+        While IsEndLine(line) = False
+            list.Add(line)
+            line = Receive(noLog)
         End While
         Return list
     End Function
@@ -102,11 +102,11 @@ Public Class PopCommand
             Dim line As String
             Try
                 For Each line In listData
-                    Dim lv As String() = line.Split(" ".ToCharArray())
+                    Dim fields As String() = line.Split(" ".ToCharArray())
                     idx += 1
                     ReDim Preserve lines(idx)
-                    lines(idx).msgNo = Int32.Parse(lv(0))
-                    lines(idx).data = lv(1)
+                    lines(idx).msgNo = Int32.Parse(fields(0))
+                    lines(idx).data = fields(1)
                 Next
                 Return lines
             Catch ex As System.IndexOutOfRangeException

@@ -32,7 +32,7 @@ Public Class PopMailController
         Dim cnt As Integer
         Dim idx As Integer
         Dim mailHead As Mail.MailItem
-        Dim ltn As Integer
+        Dim lastIndex As Integer
 
         Dim mailListData As PopCommand.ListData()
         Dim uidlData As PopCommand.ListData()
@@ -47,9 +47,9 @@ Public Class PopMailController
         Loop While mailListData IsNot Nothing AndAlso uidlData IsNot Nothing AndAlso mailListData.Length <> uidlData.Length
 
         If mailListData Is Nothing Or uidlData Is Nothing Then Throw New Exception("メール一覧取得に失敗")
-        ltn = mailListData.Length - 1
+        lastIndex = mailListData.Length - 1
 
-        For idx = 1 To ltn
+        For idx = 1 To lastIndex
             mailHead = Me.popCmd.Top(mailListData(idx).msgNo)
             If mailHead Is Nothing Then Throw New IO.IOException("Listで取得したメッセージIDが見つかりませんでした")
             mailHead.Uid = uidlData(idx).data

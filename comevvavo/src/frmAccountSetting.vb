@@ -55,11 +55,11 @@ Public Class frmAccountSetting
 
 #Region " フォームイベント "
 
-    Private Sub frmMain_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub frmAccountSetting_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Try                                                     'エラー処理開始
-            Dim agtSet As MailChecker.AccountSetting
-            For Each agtSet In mAccount.Values
-                cboTitle.Items.Add(agtSet.Title)
+            Dim account As MailChecker.AccountSetting
+            For Each account In mAccount.Values
+                cboTitle.Items.Add(account.Title)
             Next
             mChangeCause = ChangeCause.Initializing
             ' This raises SelectedIndexChanged, which loads the first account. It needs Setting
@@ -136,11 +136,11 @@ Public Class frmAccountSetting
             '       個々の要素をクローンにする。浅い? コピーだとアクセプトされても元の設定が
             '       変更されてしまう。
             mAccount = New Hashtable
-            Dim agtSet As MailChecker.AccountSetting
-            For Each agtSet In mSetting.Account.Values
+            Dim account As MailChecker.AccountSetting
+            For Each account In mSetting.Account.Values
                 ' Each account is cloned into a working table keyed by title, so edits and deletes
                 ' leave mSetting untouched until accepted.
-                mAccount.Add(agtSet.Title, agtSet.Clone)
+                mAccount.Add(account.Title, account.Clone)
             Next
 
         End Set

@@ -86,10 +86,10 @@ Public Class frmFilterEdit
         End If
 
         ' 配下のノードをセット
-        Dim fl As System.Collections.ArrayList = filter.GetFilterArray()
-        Dim filter2 As MailFilter
-        For Each filter2 In fl
-            SetTreeView(ret, filter2)
+        Dim children As System.Collections.ArrayList = filter.GetFilterArray()
+        Dim child As MailFilter
+        For Each child In children
+            SetTreeView(ret, child)
         Next
 
     End Function

@@ -149,13 +149,13 @@ Public Class frmMailList
 
             lstMailList.ContextMenu = cntMenu
             For i = 0 To mailLists.Count - 1
-                Dim s As ListViewItem = New ListViewItem()
+                Dim row As ListViewItem = New ListViewItem()
                 Dim mi As Mail.MailItem = CType(mailLists(i), Mail.MailItem)
 
-                s.Text = mi.AccountName
-                s.SubItems.Add(mi.GetHeader("From"))
-                s.SubItems.Add(mi.GetHeader("Subject"))
-                lstMailList.Items.Add(s)
+                row.Text = mi.AccountName
+                row.SubItems.Add(mi.GetHeader("From"))
+                row.SubItems.Add(mi.GetHeader("Subject"))
+                lstMailList.Items.Add(row)
             Next i
             ' Items(0) exists because of the empty check above. With 17 px rows and 3 mails, the
             ' height is 17 * 4 + 28 = 96.

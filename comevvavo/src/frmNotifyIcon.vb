@@ -147,16 +147,16 @@ Public Class frmNotifyIcon
     End Function
     Private Sub LoadSetting()
         SyncLock mLockObj
-            Dim sameCount As Integer = 0
+            Dim generation As Integer = 0
             Dim errorMessage As String = ""
             ' LoadSettingSub returns False only when the user has agreed to restore a backup. Each
             ' retry copies the next older generation over setting.bin, for example .1 on the first
             ' failure and .2 on the second. The loop ends when a file loads or a numbered backup
             ' is missing.
             Do While Not Me.LoadSettingSub(errorMessage)
-                sameCount += 1
+                generation += 1
                 Dim settingFile As String = GetSettingFile()
-                Dim backupFile As String = settingFile & "." & sameCount.ToString()
+                Dim backupFile As String = settingFile & "." & generation.ToString()
                 If IO.File.Exists(backupFile) Then
                     IO.File.Copy(backupFile, settingFile, True)
                 Else
@@ -608,14 +608,14 @@ Public Class frmNotifyIcon
             ' count and the error follows.
             If 0 < errCount And Not Me.mSetting.ErrorIconOff Then
                 notifyicon.Icon = mErrorIcon
-                Dim tmpString As String
-                tmpString = notifyicon.Text & ControlChars.CrLf & errMessage
+                Dim iconText As String
+                iconText = notifyicon.Text & ControlChars.CrLf & errMessage
                 ' NotifyIcon.Text accepts at most 63 characters, so the combined count and error
                 ' text is cut to fit.
-                If tmpString.Length < 64 Then
-                    notifyicon.Text = tmpString
+                If iconText.Length < 64 Then
+                    notifyicon.Text = iconText
                 Else
-                    notifyicon.Text = tmpString.Substring(0, 63)
+                    notifyicon.Text = iconText.Substring(0, 63)
                 End If
             End If
             Me.ChangeMenuEnable(True)
@@ -768,16 +768,13 @@ Public Class frmNotifyIcon
     Private Sub SetListFrmInfo()
         ' This does nothing once the list window is closed or was never created.
         If Me.mFrmList IsNot Nothing AndAlso Me.mFrmList.Created Then
-            Dim channelWidthes As New System.Collections.ArrayList
-            Dim columnCount As Integer
+            Dim columnWidthes As New System.Collections.ArrayList
             For Each item As ColumnHeader In Me.mFrmList.lstMailList.Columns
-                channelWidthes.Add(item.Width)
-                columnCount += 1
-
+                columnWidthes.Add(item.Width)
             Next
             Me.mGUISetting.ListPos = New System.Drawing.Point(Me.mFrmList.Left, Me.mFrmList.Top)
             Me.mGUISetting.ListSize = Me.mFrmList.Size
-            Me.mGUISetting.ListColumn.ColumnWidthes = channelWidthes
+            Me.mGUISetting.ListColumn.ColumnWidthes = columnWidthes
             Me.SaveGUISetting()
         End If
     End Sub

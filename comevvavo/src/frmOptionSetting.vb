@@ -25,7 +25,7 @@ Public Class frmOptionSetting
     '------------------------------------------------------------------------------
     ' コントロールのイベント
     '------------------------------------------------------------------------------
-    Private Sub frmSetting_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub frmOptionSetting_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         ' A value outside its control's range throws here, for example an Interval of 0 or above
         ' 192. The error is shown, and the fields after it keep their designer defaults.
         Try

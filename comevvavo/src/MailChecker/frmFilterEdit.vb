@@ -60,7 +60,7 @@ Public Class frmFilterEdit
     ''' filter structure. The return value is always Nothing.
     ''' </summary>
     Private Function SetTreeView(ByRef node As TreeNode, ByRef filter As MailFilter) As TreeNode
-        Dim parent As New TreeNode
+        Dim current As New TreeNode
         Dim filterList As ArrayList
         Dim exist As String
         If node Is Nothing Then
@@ -68,7 +68,7 @@ Public Class frmFilterEdit
             node.Text = cRootName
             node.Checked = filter.Enable
             node.Tag = filter
-            parent = node
+            current = node
         Else
             If filter.Exist = True Then
                 exist = "を含む"
@@ -77,16 +77,16 @@ Public Class frmFilterEdit
             End If
             ' HeaderName is an index into cboHeader's items: 0 From, 1 To, 2 Subject. For example,
             ' 2 with "sale" gives "Subject : saleを含む".
-            parent.Text = cboHeader.Items.Item(filter.HeaderName) & " : " & filter.TargetString & exist
-            parent.Checked = filter.Enable
-            parent.Tag = filter
-            node.Nodes.Add(parent)
+            current.Text = cboHeader.Items.Item(filter.HeaderName) & " : " & filter.TargetString & exist
+            current.Checked = filter.Enable
+            current.Tag = filter
+            node.Nodes.Add(current)
         End If
 
         filterList = filter.GetFilterArray
         Dim one As MailFilter
         For Each one In filterList
-            Call SetTreeView(parent, one)
+            Call SetTreeView(current, one)
         Next
 
         Return Nothing

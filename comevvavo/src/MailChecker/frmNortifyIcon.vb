@@ -347,10 +347,9 @@ Public Class frmNortifyIcon
         End Try
     End Sub
     Private Function GetMail(ByVal mc As MailControl, ByVal ac As AccountSetting) As MailControl
-        Dim myCount As Integer
+        Dim mailCount As Integer
         Dim myCrypto As Crypto
-        Dim myBool As Boolean
-        Dim myEx As Exception
+        Dim loggedIn As Boolean
 
         With mc
             Try
@@ -363,13 +362,13 @@ Public Class frmNortifyIcon
                 .Password = myCrypto.Decrypt(ac.Password)
                 If mSetting.TimeOut <> 0 Then .TimeOut = mSetting.TimeOut * 1000
                 .Connect()
-                myBool = .Login()
-                If myBool = False Then
+                loggedIn = .Login()
+                If loggedIn = False Then
                     ShowCommunicationError(ac.Title & " のログインに失敗しました")
                     Return Nothing
                 Else
-                    myCount = .SearchMail()
-                    If myCount = -1 Then
+                    mailCount = .SearchMail()
+                    If mailCount = -1 Then
                         ShowCommunicationError("メールの確認に失敗しました")
                         Return Nothing
                     Else
@@ -378,8 +377,7 @@ Public Class frmNortifyIcon
                     End If
                 End If
             Catch ex As Exception
-                myEx = ex
-                ShowCommunicationError(ac.Title & "で何らかの通信エラーが発生しました" & vbCrLf & myEx.Message)
+                ShowCommunicationError(ac.Title & "で何らかの通信エラーが発生しました" & vbCrLf & ex.Message)
                 If mSetting.LogOutput = True Then
                     Dim log As New Logger
                     log.PutLog(ex.Message)

@@ -18,7 +18,7 @@ Public Class frmOptionSetting
         End Set
     End Property
 
-    Private Sub frmSetting_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub frmOptionSetting_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Try
             ' If a stored value lies outside a control's Minimum to Maximum range, the assignment
             ' throws and the remaining fields keep their designer defaults.
