@@ -60,27 +60,20 @@ Public Class PopCommand
 #Region "メソッド"
 
     Public Function Connect() As Boolean
-        Dim recv As String
-        recv = ReceiveLine()
+        ReceiveLine()
         Return Nothing
     End Function
 
     Public Function SendUser(ByVal user As String) As Boolean
         SendMsg("USER " & user.Trim(), True)
         Me.protocolLog.Enqueue("USER *****")
-        Dim recv As String = ReceiveLine()
-        Dim res As Boolean = IsOkResponse(recv)
-        If res = False Then Return False
-        Return True
+        Return IsOkResponse(ReceiveLine())
     End Function
 
     Public Function SendPass(ByVal pass As String) As Boolean
         SendMsg("PASS " & pass.Trim(), True)
         Me.protocolLog.Enqueue("PASS *****")
-        Dim recv As String = ReceiveLine()
-        Dim res As Boolean = IsOkResponse(recv)
-        If res = False Then Return False
-        Return True
+        Return IsOkResponse(ReceiveLine())
     End Function
 
     Public Overloads Function List() As ListData()
@@ -132,17 +125,12 @@ Public Class PopCommand
     End Function
 
     Private Function IsOkResponse(ByVal recv As String) As Boolean
-        Dim regOK As New Regex("\+OK")
-        Dim match As Match = regOK.Match(recv)
-        Return match.Success
+        Return Regex.IsMatch(recv, "\+OK")
     End Function
 
     Public Function Logout() As Boolean
         SendMsg("QUIT")
-        Dim recv As String = ReceiveLine()
-        Dim res As Boolean = IsOkResponse(recv)
-        If res = False Then Return False
-        Return True
+        Return IsOkResponse(ReceiveLine())
     End Function
 
     Private Sub SendMsg(ByVal msg As String, Optional ByVal noLog As Boolean = False)

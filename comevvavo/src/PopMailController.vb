@@ -22,9 +22,7 @@ Public Class PopMailController
     End Sub
 
     Public Overrides Function Logout() As Boolean
-        Dim res As Boolean = Me.popCmd.Logout()
-        If res = False Then Return False
-        Return True
+        Return Me.popCmd.Logout()
     End Function
 
     Public Overrides Function SearchMail() As Integer
@@ -59,12 +57,8 @@ Public Class PopMailController
     End Function
 
     Public Overrides Function Login() As Boolean
-        Dim res As Boolean
-        res = Me.popCmd.SendUser(Me.UserID)
-        If res = False Then Return False
-        res = Me.popCmd.SendPass(Me.Password)
-        If res = False Then Return False
-        Return True
+        If Not Me.popCmd.SendUser(Me.UserID) Then Return False
+        Return Me.popCmd.SendPass(Me.Password)
     End Function
 
 #End Region

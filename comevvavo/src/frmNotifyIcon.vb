@@ -413,11 +413,7 @@ Public Class frmNotifyIcon
             Throw New IO.FileNotFoundException("指定されたプログラムが見つかりません")
         End If
 
-        Dim p As New Process
-
-        With p
-            .Start(Me.mSetting.MailerPath, mSetting.MailerOption)
-        End With
+        Process.Start(Me.mSetting.MailerPath, mSetting.MailerOption)
         ' After launching the mailer, the animation stops and the list window is hidden.
         Me.IconAnimation = False
         Me.mFrmList.HideWindow()
@@ -725,12 +721,10 @@ Public Class frmNotifyIcon
                 End If
 
                 .Connect()
-                Dim loginSucces As Boolean = .Login()
-                If Not loginSucces Then
+                If Not .Login() Then
                     Throw New IO.IOException("ログインに失敗しました")
                 End If
-                Dim searchSucces As Integer = .SearchMail()
-                If searchSucces = -1 Then
+                If .SearchMail() = -1 Then
                     Throw New IO.IOException("メールの確認に失敗しました")
                 End If
                 .Logout()

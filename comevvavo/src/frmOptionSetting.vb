@@ -68,7 +68,7 @@ Public Class frmOptionSetting
                 Me.numTimeOut.Enabled = True
             End If
             ' タイムアウト時間設定
-            Me.numTimeOut.Value = CDec(mSetting.TimeOut)
+            Me.numTimeOut.Value = mSetting.TimeOut
 
             ' アイコンダブルクリック時動作設定
             ' 設定を読み込む

@@ -230,7 +230,7 @@ Public Class frmFilterEdit
     Private Sub tvFilter_AfterCheck(ByVal sender As Object, ByVal e As System.Windows.Forms.TreeViewEventArgs) Handles tvFilter.AfterCheck
         Try
             'プログラムから操作された時はAction=0
-            If e.Action <> 0 Then
+            If e.Action <> TreeViewAction.Unknown Then
                 Call Me.ChangeCheckbox(e.Node, e.Node.Checked)
             End If
         Catch exNull As NullReferenceException

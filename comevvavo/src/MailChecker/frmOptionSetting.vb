@@ -88,10 +88,8 @@ Public Class frmOptionSetting
     ''' the user turns logging on.
     ''' </summary>
     Private Sub chkLogOutput_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles chkLogOutput.Click
-        Const checkedValue As Boolean = True
-
         '選択されている場合は警告内容を表示する
-        If chkLogOutput.Checked = checkedValue Then
+        If chkLogOutput.Checked Then
             MessageWindow.ShowWarningInfo("このオプションをチェックすると nemchi.exe のあるフォルダに Log.txt というファイル名で通信ログを書き出します" & vbNewLine & "メールの内容もそのまま書き出しますので、通常はチェックしないでください")
         End If
     End Sub
