@@ -566,7 +566,7 @@ Public Class frmNotifyIcon
                         ex = ex.InnerException
                     Loop While Not ex Is Nothing
                     If mSetting.LogOutput Then
-                        With New Logger(IO.Path.Combine(GetSettingFolder(), cLogName))
+                        With New Logger()
                             .PutLog(errMessage)
                             .Close()
                         End With
@@ -738,7 +738,7 @@ Public Class frmNotifyIcon
                 ' is written even when login or search fails.
                 .Close()
                 If mSetting.LogOutput Then
-                    With New Logger(IO.Path.Combine(GetSettingFolder(), cLogName))
+                    With New Logger()
                         Do While mc IsNot Nothing AndAlso mc.HasNextLog
                             .Put(mc.GetNextLog)
                         Loop
